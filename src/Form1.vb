@@ -745,10 +745,12 @@ Public Class Form1
                 ende = InStr(line2, """ Text=", CompareMethod.Text)
                 dummy = Mid(line2, Anfang, ende - Anfang)
             End If
-            ' On a match the entry line is replaced by the next line read, and that line goes to
-            ' the output in its place.
+            ' A matching entry line is left out, so the next line, another entry of the same title
+            ' too, is checked in its own turn.
             If AttributeText(My.Application.CommandLineArgs(0)) = dummy Then
-                line2 = path.ReadLine
+                dummy = ""
+                i = i + 1
+                Continue Do
             ElseIf line2 = "</TimerEntries>" And i = 3 Then
                 line = (line & line2 & vbLf)
                 MsgBox("Keine Aufnahme geplant!" & line2)
@@ -815,7 +817,7 @@ Public Class Form1
         ' The task starts 30 seconds after the given time. The end is the given time plus laenge,
         ' measured from the unshifted start.
         endTim = DateAdd("s", 30, CDate(XmlTimeSt)) 'string datumzeit converted and thirty seconds overlaped
-        dateiTime = DateAdd("s", laenge, CDate(endStamp)) 'end datum, als date, hinzufügen von länge
+        dateiTime = DateAdd("s", CDbl(laenge), CDate(endStamp)) 'end datum, als date, hinzufügen von länge
 
         ' CStr of a Date follows the current culture. The Mid calls assume dd.MM.yyyy HH:mm:ss,
         ' with day at 1, month at 4, year at 7 and the time from 11. With the space turned into T,
@@ -1202,7 +1204,7 @@ Public Class Form1
     ''' </summary>
     Private Function stationDVBT(ByVal pa As String) As Array
         Dim Sender As String
-        Dim path4 As String = PATH4
+        Dim path4 As String = Me.PATH4
         Dim Senderliste(100) As String
         Dim i As Integer
         Dim Anfang As Object
@@ -1272,7 +1274,7 @@ Public Class Form1
     ''' </summary>
     Private Function stationAnalog(ByVal pa As String) As Array
         Dim Sender
-        Dim path4 As String = PATH4
+        Dim path4 As String = Me.PATH4
         Dim Senderliste(100) As String
         Dim i As Integer
         Dim Anfang As Object
@@ -1334,7 +1336,7 @@ Public Class Form1
     ''' </summary>
     Private Function stationDVBC(ByVal pa As String) As Array
         Dim Sender
-        Dim path4 As String = PATH4
+        Dim path4 As String = Me.PATH4
         Dim Senderliste(100) As String
         Dim i As Integer
         Dim Anfang As Object
@@ -1397,7 +1399,7 @@ Public Class Form1
     ''' </summary>
     Private Function stationSat(ByVal pa As String) As Array
         Dim Sender
-        Dim path4 As String = PATH4
+        Dim path4 As String = Me.PATH4
         Dim Senderliste(100) As String
         Dim i As Integer
         Dim Anfang As Object
