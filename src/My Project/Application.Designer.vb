@@ -1,6 +1,5 @@
 Namespace My
     Partial Friend Class MyApplication
-        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.Terra.Form1
         End Sub
