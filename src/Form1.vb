@@ -754,6 +754,8 @@ Public Class Form1
             ElseIf line2 = "</TimerEntries>" And i = 3 Then
                 line = (line & line2 & vbLf)
                 MsgBox("Keine Aufnahme geplant!" & line2)
+                i = i + 1
+                Continue Do
             End If
             ' dummy is reset after each appended line so a matched title does not carry over.
             If i > 0 Then
@@ -899,7 +901,7 @@ Public Class Form1
             datu(i) = item
             i = i + 1
         Next item
-        IIf(datu(11) = "", language = "", language = datu(11))
+        language = IIf(datu(11) = "", "", datu(11))
 
         Wd1 = ""
         datestart = ""
@@ -914,7 +916,7 @@ Public Class Form1
         Dim datumteil2 As Object
 
 
-        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth & "-" & recordDay & "-" & recordHour & "-" & recordMin
+        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth.PadLeft(2, "0"c) & "-" & recordDay.PadLeft(2, "0"c) & "-" & recordHour.PadLeft(2, "0"c) & "-" & recordMin.PadLeft(2, "0"c)
         checkDat = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
         checkDat = DateTime.Parse(CStr(checkDat))
@@ -943,7 +945,7 @@ Public Class Form1
 
         datestoprec = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
 
-        If datestartRec > datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
+        If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
 
             os = "Windows_NT".ToUpper()
             If os = My.Application.GetEnvironmentVariable("os").ToUpper() Then
@@ -1014,7 +1016,7 @@ Public Class Form1
             datu(i) = item
             i = i + 1
         Next item
-        IIf(datu(11) = "", language = "", language = datu(11))
+        language = IIf(datu(11) = "", "", datu(11))
 
         Wd1 = ""
         datestart = ""
@@ -1029,7 +1031,7 @@ Public Class Form1
         Dim datumteil2 As Object
 
 
-        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth & "-" & recordDay & "-" & recordHour & "-" & recordMin
+        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth.PadLeft(2, "0"c) & "-" & recordDay.PadLeft(2, "0"c) & "-" & recordHour.PadLeft(2, "0"c) & "-" & recordMin.PadLeft(2, "0"c)
         checkDat = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
         checkDat = DateTime.Parse(CStr(checkDat))
@@ -1056,7 +1058,7 @@ Public Class Form1
 
         datestoprec = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
 
-        If datestartRec > datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
+        If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
             os = " /SAJ " & Chr(34) & startStop & Chr(34) & " /SJ applicationname=" & Chr(34) & PATH0 & "\InstTool.exe" & Chr(34) & " Parameters=" & Chr(34) & "" & Chr(34) & " Workingdirectory=" & Chr(34) & PATH0 & Chr(34) & " creator=" _
                   & arg & " RunOnlyIfLoggedOn=1 SystemRequired=1 deletewhendone=1 /CTJ startdate=" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "/" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "/" & checkDat.Year & " starttime=" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & " disabled=0 type=once /SC " & Chr(34) & arg & Chr(34) & " " & Chr(34) & language & Chr(34)
             Process.Start(PATH5, os)
@@ -1113,7 +1115,7 @@ Public Class Form1
             datu(i) = item
             i = i + 1
         Next item
-        IIf(datu(11) = "", language = "", language = datu(11))
+        language = IIf(datu(11) = "", "", datu(11))
 
         Wd1 = ""
         datestart = ""
@@ -1128,9 +1130,9 @@ Public Class Form1
         Dim datumteil2 As Object
 
 
-        ' The recorder task name uses the arguments as passed, so hour 20 with minute "5" ends in
-        ' "-20-5". The wake task name below is zero-padded.
-        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth & "-" & recordDay & "-" & recordHour & "-" & recordMin
+        ' The recorder task name is zero-padded like the wake task name below, so the file scan
+        ' finds its parts at fixed places.
+        scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth.PadLeft(2, "0"c) & "-" & recordDay.PadLeft(2, "0"c) & "-" & recordHour.PadLeft(2, "0"c) & "-" & recordMin.PadLeft(2, "0"c)
         checkDat = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         ' Subtracting two minutes carries across midnight: a start at 00:01 gives 23:59 on the
         ' previous day.
@@ -1151,8 +1153,7 @@ Public Class Form1
         ' Only the last file enumerated sets datestartRec; each earlier value is overwritten.
         For Each scheduleCleaner In My.Computer.FileSystem.GetFiles(PATH6, FileIO.SearchOption.SearchTopLevelOnly, "THCScheduledTask*")
             ' GetName strips the folder. The 16-character prefix puts the year at 17, month at 22,
-            ' day at 25, hour at 28 and minute at 31. Names must therefore be zero-padded like the
-            ' wake task's; an unpadded name shifts the positions and CDate can throw.
+            ' day at 25, hour at 28 and minute at 31, as both task names are zero-padded.
             scheduleCleaner = FileIO.FileSystem.GetName(scheduleCleaner)
             scheduleCleanerYear = Mid(scheduleCleaner, 17, 4)
             scheduleCleanerMonth = Mid(scheduleCleaner, 22, 2)
@@ -1164,14 +1165,13 @@ Public Class Form1
 
         datestoprec = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
 
-        ' Tasks are registered only when no task file was found (datestartRec still at its start
-        ' value) or the found one is later than this recording. Otherwise nothing is registered,
-        ' although timelist has already written the entry.
-        If datestartRec > datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
+        ' Tasks are registered unless the task file found is this recording's own, so a task of
+        ' another recording, earlier or later, does not keep this one from starting.
+        If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
             ' Both tasks get the recording duration as length, so the wake task's end boundary
             ' lies two minutes before the recorder task's.
             setScheduler(CStr(checkDat.Year) & "-" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "T" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & ":00", recordDur, """" & PATH0 & "\InstTool.exe" & """", startStop, False)
-            setScheduler(recordYear & "-" & recordMonth & "-" & recordDay & "T" & recordHour & ":" & recordMin & ":00", recordDur, """" & PATH0 & "\CinergyDVR.exe" & """", scheduleRecordername, True)
+            setScheduler(recordYear & "-" & recordMonth & "-" & recordDay & "T" & recordHour.PadLeft(2, "0"c) & ":" & recordMin.PadLeft(2, "0"c) & ":00", recordDur, """" & PATH0 & "\CinergyDVR.exe" & """", scheduleRecordername, True)
         End If
     End Sub
 
@@ -1628,7 +1628,7 @@ Public Class Form1
         Dim i As Integer = 0
         ' GetProcessesByName matches the process name without path or extension, and every match
         ' is killed.
-        Dim tasksList() As Process = Process.GetProcessesByName(PATH0)
+        Dim tasksList() As Process = Process.GetProcessesByName("CinergyDVR")
         Dim tasksItem As Process
         i = 1
 

@@ -12,6 +12,15 @@ Public Class DeleteTests
     End Sub
 
     <Fact>
+    Public Sub EmptyListWithClosingTagOnLineFourStaysWhole()
+        Using t As New TerraRun()
+            File.WriteAllText(t.TimerList, "<?xml version=""1.0""?>" & vbLf & "<Timerlist>" & vbLf & "<TimerEntries>" & vbLf & "</TimerEntries>" & vbLf & "</Timerlist>" & vbLf)
+            t.RunAnswering("Tatort", "DeleteEntry")
+            Assert.Empty(t.Entries())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NoTimerListShowsMessage()
         Using t As New TerraRun()
             File.Delete(t.TimerList)

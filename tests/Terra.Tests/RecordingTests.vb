@@ -68,12 +68,22 @@ Public Class RecordingTests
     End Sub
 
     <Fact>
-    Public Sub EarlierTaskFileAlreadyThereRegistersNoNewTasks()
+    Public Sub EarlierTaskFileAlreadyThereStillGetsBothTasks()
         Using t As New TerraRun("Voreinstellung = nein")
             File.WriteAllText(Path.Combine(t.Tasks, "THCScheduledTask2026-12-20-20-13"), "")
             t.Run(TerraRun.Request("ZDF", "20", "15", "1800"))
             Assert.Single(t.Entries())
-            Assert.Equal({"THCScheduledTask2026-12-20-20-13"}, t.TaskNames())
+            Assert.Equal({"THCScheduledTask2026-12-20-20-13", "THCScheduledTask2026-12-22-20-13", "THCScheduledTask2026-12-22-20-15"}, t.TaskNames())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnpaddedDateGivesPaddedTaskNamesThatALaterRunReads()
+        Using t As New TerraRun("Voreinstellung = nein")
+            t.Run("Krimi", "ZDF", "krimi", "1800", "9", "5", "5", "1", "2027", "4712", "anna")
+            t.Run(TerraRun.Request("ZDF", "20", "15", "1800"))
+            Assert.Equal(2, t.Entries().Count)
+            Assert.Equal({"THCScheduledTask2026-12-22-20-13", "THCScheduledTask2026-12-22-20-15", "THCScheduledTask2027-01-05-09-03", "THCScheduledTask2027-01-05-09-05"}, t.TaskNames())
         End Using
     End Sub
 End Class
