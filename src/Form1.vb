@@ -911,8 +911,8 @@ Public Class Form1
 
         'Angaben für das Schreiben der Funktion SchedulerStartUp:
         Dim scheduleRecordername As String
-        Dim startStop As String
-        Dim absefteil As Object
+        Dim scheduleWakename As String
+        Dim datumteil As Object
         Dim datumteil2 As Object
 
 
@@ -921,11 +921,11 @@ Public Class Form1
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
         checkDat = DateTime.Parse(CStr(checkDat))
 
-        Dim absefteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
-        absefteil = absefteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
-        datumteil2 = absefteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
-        absefteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
-        startStop = absefteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
+        Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
+        datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
+        datumteil2 = datumteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
+        datumteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
+        scheduleWakename = datumteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
         'Datumsvergleich von älterem und neuerem Datum von beiden Versionen bei Schnellerwachen
         Dim scheduleCleanerYear As String = ""
         Dim scheduleCleanerMonth As Object = ""
@@ -949,14 +949,14 @@ Public Class Form1
 
             os = "Windows_NT".ToUpper()
             If os = My.Application.GetEnvironmentVariable("os").ToUpper() Then
-                os = " /SAJ " & Chr(34) & startStop & Chr(34) & " /SJ applicationname=" & Chr(34) & PATH0 & "\InstTool.exe" & Chr(34) & " Parameters=" & Chr(34) & "" & Chr(34) & " Workingdirectory=" & Chr(34) & PATH0 & Chr(34) & " creator=" _
+                os = " /SAJ " & Chr(34) & scheduleWakename & Chr(34) & " /SJ applicationname=" & Chr(34) & PATH0 & "\InstTool.exe" & Chr(34) & " Parameters=" & Chr(34) & "" & Chr(34) & " Workingdirectory=" & Chr(34) & PATH0 & Chr(34) & " creator=" _
                       & arg & " RunOnlyIfLoggedOn=1 SystemRequired=1 deletewhendone=1 /CTJ startdate=" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "/" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "/" & checkDat.Year & " starttime=" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & " disabled=0 type=once /SC " & Chr(34) & arg & Chr(34) & " " & Chr(34) & language & Chr(34)
                 ' PATH5 is overwritten on the form, so later calls in the same run see the changed
                 ' value.
                 PATH5 = Chr(34) & PATH5 & Chr(34)
             Else
                 PATH5 = "schtasks"
-                os = " /create /tn " & startStop & " /tr " & Chr(34) & Chr(39) & PATH0 & "\InstTool.exe" & Chr(39) & Chr(34) & " /st " & recordHour & ":" & recordMin & " /sc einmal /sd " & recordDay & "/" & recordMonth & "/" & recordYear
+                os = " /create /tn " & scheduleWakename & " /tr " & Chr(34) & Chr(39) & PATH0 & "\InstTool.exe" & Chr(39) & Chr(34) & " /st " & recordHour & ":" & recordMin & " /sc einmal /sd " & recordDay & "/" & recordMonth & "/" & recordYear
             End If
             Process.Start(PATH5, os)
 
@@ -1026,8 +1026,8 @@ Public Class Form1
 
         'Angaben für das Schreiben der Funktion SchedulerStartUp:
         Dim scheduleRecordername As String
-        Dim startStop As String
-        Dim absefteil As Object
+        Dim scheduleWakename As String
+        Dim datumteil As Object
         Dim datumteil2 As Object
 
 
@@ -1036,11 +1036,11 @@ Public Class Form1
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
         checkDat = DateTime.Parse(CStr(checkDat))
 
-        Dim absefteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
-        absefteil = absefteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
-        datumteil2 = absefteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
-        absefteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
-        startStop = absefteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
+        Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
+        datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
+        datumteil2 = datumteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
+        datumteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
+        scheduleWakename = datumteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
         'Datumsvergleich von älterem und neuerem Datum von beiden Versionen bei Schnellerwachen
         Dim scheduleCleanerYear As String = ""
         Dim scheduleCleanerMonth As Object = ""
@@ -1059,7 +1059,7 @@ Public Class Form1
         datestoprec = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
 
         If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
-            os = " /SAJ " & Chr(34) & startStop & Chr(34) & " /SJ applicationname=" & Chr(34) & PATH0 & "\InstTool.exe" & Chr(34) & " Parameters=" & Chr(34) & "" & Chr(34) & " Workingdirectory=" & Chr(34) & PATH0 & Chr(34) & " creator=" _
+            os = " /SAJ " & Chr(34) & scheduleWakename & Chr(34) & " /SJ applicationname=" & Chr(34) & PATH0 & "\InstTool.exe" & Chr(34) & " Parameters=" & Chr(34) & "" & Chr(34) & " Workingdirectory=" & Chr(34) & PATH0 & Chr(34) & " creator=" _
                   & arg & " RunOnlyIfLoggedOn=1 SystemRequired=1 deletewhendone=1 /CTJ startdate=" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "/" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "/" & checkDat.Year & " starttime=" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & " disabled=0 type=once /SC " & Chr(34) & arg & Chr(34) & " " & Chr(34) & language & Chr(34)
             Process.Start(PATH5, os)
 
@@ -1125,8 +1125,8 @@ Public Class Form1
 
         'Angaben für das Schreiben der Funktion SchedulerStartUp:
         Dim scheduleRecordername As String
-        Dim startStop As String
-        Dim absefteil As Object
+        Dim scheduleWakename As String
+        Dim datumteil As Object
         Dim datumteil2 As Object
 
 
@@ -1139,11 +1139,11 @@ Public Class Form1
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
         checkDat = DateTime.Parse(CStr(checkDat))
 
-        Dim absefteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
-        absefteil = absefteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
-        datumteil2 = absefteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
-        absefteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
-        startStop = absefteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
+        Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
+        datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
+        datumteil2 = datumteil & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "-"
+        datumteil = datumteil2 & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & "-"
+        scheduleWakename = datumteil & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute)
         'Datumsvergleich von älterem und neuerem Datum von beiden Versionen bei Schnellerwachen
         Dim scheduleCleanerYear As String = ""
         Dim scheduleCleanerMonth As Object = ""
@@ -1170,7 +1170,7 @@ Public Class Form1
         If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
             ' Both tasks get the recording duration as length, so the wake task's end boundary
             ' lies two minutes before the recorder task's.
-            setScheduler(CStr(checkDat.Year) & "-" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "T" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & ":00", recordDur, """" & PATH0 & "\InstTool.exe" & """", startStop, False)
+            setScheduler(CStr(checkDat.Year) & "-" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "T" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & ":00", recordDur, """" & PATH0 & "\InstTool.exe" & """", scheduleWakename, False)
             setScheduler(recordYear & "-" & recordMonth & "-" & recordDay & "T" & recordHour.PadLeft(2, "0"c) & ":" & recordMin.PadLeft(2, "0"c) & ":00", recordDur, """" & PATH0 & "\CinergyDVR.exe" & """", scheduleRecordername, True)
         End If
     End Sub
