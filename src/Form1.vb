@@ -333,7 +333,7 @@ Public Class Form1
         Dim dur As String
         Dim Anfang As Integer
         Dim c As Object
-        Dim dummy As MsgBoxResult
+        Dim answer As MsgBoxResult
         Dim recordMin As String
         Dim recordHour As String
         Dim recordDay As String
@@ -469,7 +469,7 @@ Public Class Form1
                     End If
 
                     If checkDat < Now() And datum > Now() And checkDat = CDate("13.06.2000 20:55:00") Then 'entweder schon in der Vergangenheit Anfangszeit==jetzt
-                        If dummy = 101 Then
+                        If answer = 101 Then
                             span = datum.Subtract(DateTime.Now)
                             ' Interval is in milliseconds. With 1200 seconds left, (1200 + 40) *
                             ' 1000 gives 1,240,000.
@@ -506,7 +506,7 @@ Public Class Form1
         Dim dur As String
         Dim Anfang As Integer
         Dim c As Object
-        Dim dummy As MsgBoxResult
+        Dim answer As MsgBoxResult
         Dim recordMin As String
         Dim recordHour As String
         Dim recordDay As String
@@ -624,8 +624,8 @@ Public Class Form1
                                 End If
 
                                 If checkDat < Now() And datum > Now() And checkDat = CDate("13.06.2000 20:55:00") Then 'entweder schon in der Vergangenheit Anfangszeit==jetzt
-                                    dummy = MsgBox("Achtung! Zur Zeit nimmt die TV Karte auf:" & vbLf & "Soll der Eintrag nach Beendigung der" & vbLf & "Aufnahme vorgenommen werden?" & vbLf & vbLf & "Momentane Aufnahme startete:" & vbLf & checkDat & vbLf & "Momentane Aufnahme endet:" & vbLf & datum, MsgBoxStyle.OkCancel)
-                                    If dummy = MsgBoxResult.Ok Then
+                                    answer = MsgBox("Achtung! Zur Zeit nimmt die TV Karte auf:" & vbLf & "Soll der Eintrag nach Beendigung der" & vbLf & "Aufnahme vorgenommen werden?" & vbLf & vbLf & "Momentane Aufnahme startete:" & vbLf & checkDat & vbLf & "Momentane Aufnahme endet:" & vbLf & datum, MsgBoxStyle.OkCancel)
+                                    If answer = MsgBoxResult.Ok Then
                                         span = datum.Subtract(DateTime.Now)
                                         Timer1.Interval = (span.TotalSeconds + 40) * 1000
                                         Timer1.Enabled = True
@@ -717,7 +717,7 @@ Public Class Form1
     Private Sub timelistM()
         Dim i As Integer
         Dim line As String = "<?xml version=" & Chr(34) & "1.0" & Chr(34) & "?>" & vbLf
-        Dim dummy As Object = ""
+        Dim title As Object = ""
         Dim line2 As Object = ""
         i = 0
         Dim Anfang As Object = 0
@@ -743,12 +743,12 @@ Public Class Form1
                 ' value ends before the Text marker.
                 Anfang = InStr(line2, """ Title=", CompareMethod.Text) + 9
                 ende = InStr(line2, """ Text=", CompareMethod.Text)
-                dummy = Mid(line2, Anfang, ende - Anfang)
+                title = Mid(line2, Anfang, ende - Anfang)
             End If
             ' A matching entry line is left out, so the next line, another entry of the same title
             ' too, is checked in its own turn.
-            If AttributeText(My.Application.CommandLineArgs(0)) = dummy Then
-                dummy = ""
+            If AttributeText(My.Application.CommandLineArgs(0)) = title Then
+                title = ""
                 i = i + 1
                 Continue Do
             ElseIf line2 = "</TimerEntries>" And i = 3 Then
@@ -757,10 +757,10 @@ Public Class Form1
                 i = i + 1
                 Continue Do
             End If
-            ' dummy is reset after each appended line so a matched title does not carry over.
+            ' title is reset after each appended line so a matched title does not carry over.
             If i > 0 Then
                 line = (line & line2 & vbLf)
-                dummy = ""
+                title = ""
             End If
             i = i + 1
         Loop
@@ -773,9 +773,9 @@ Public Class Form1
     ''' <summary>
     ''' This registers one task through the Task Scheduler 2.0 COM interface, bound late. XmlTimeSt
     ''' is the start as yyyy-MM-ddTHH:mm:ss, laenge a duration in seconds, prog the quoted
-    ''' executable and name the task name. dummy adds the recorder arguments.
+    ''' executable and name the task name. withArguments adds the recorder arguments.
     ''' </summary>
-    Private Sub setScheduler(ByVal XmlTimeSt As String, ByVal laenge As String, ByVal prog As String, ByVal name As String, ByVal dummy As Boolean)
+    Private Sub setScheduler(ByVal XmlTimeSt As String, ByVal laenge As String, ByVal prog As String, ByVal name As String, ByVal withArguments As Boolean)
         ' Access the Task Scheduler
         Dim sc As Object = CreateObject("Schedule.Service")
         sc.Connect()
@@ -843,7 +843,7 @@ Public Class Form1
         ' Add an action to the task
         Dim execObject As Object = newTask.Actions.Create(0)
         execObject.Path = prog
-        If dummy Then
+        If withArguments Then
             execObject.Arguments = "-scheduler -silent"
         End If
         ' Flag 6 creates the task or updates one of the same name, so registering a name twice
