@@ -157,10 +157,10 @@ Public Class Form1
 
     Private Function Para() As String
         'Programm: zwischen doppelten Hochkommata: macht normales Hochkomma
-        Dim recordkey As String
+        Dim recordChannel As String
         Dim record As String
         Dim recordLen As String
-        Dim recordStation As Object
+        Dim recordChannelKey As Object
         Dim recordsr As Object
         Dim recordTitle As Object
         Dim recordText As Object
@@ -177,18 +177,18 @@ Public Class Form1
         Dim recordSa As Object
         Dim recordUI As String
         Dim recordLg As Object
-        Dim recordS1 As Object
-        Dim recordS2 As Object
-        Dim recordAC As Object
+        Dim recordLg2 As Object
+        Dim recordPreRec As Object
+        Dim recordPostRec As Object
         Dim recordSH As Object
         Dim recordZu As Object
         Dim recordTR As Object
-        Dim recordTS As Object
+        Dim recordTileSize As Object
         Dim recordTi As Object
         Dim recordRF As Object
         Dim recordAu As String
         Dim recordAC3 As Object
-        Dim recordAud As Object
+        Dim recordSubtitle As Object
         Dim recordRad As Object
 
         Dim recordMin As String
@@ -219,8 +219,8 @@ Public Class Form1
         recordHour = f.Hour
         recordMin = f.Minute
 
-        recordkey = ""
-        recordStation = ""
+        recordChannel = ""
+        recordChannelKey = ""
         recordsr = ""
         recordTitle = ""
         recordText = ""
@@ -241,36 +241,36 @@ Public Class Form1
         If PATH8 = "0" Then
             ' Element (1) of the station array, its Name, goes into Channel, and element (0) goes
             ' into ChannelKey.
-            recordkey = stationDVBT(My.Application.CommandLineArgs(1))(1)
+            recordChannel = stationDVBT(My.Application.CommandLineArgs(1))(1)
             recordsr = "0"
-            recordStation = stationDVBT(My.Application.CommandLineArgs(1))(0)
+            recordChannelKey = stationDVBT(My.Application.CommandLineArgs(1))(0)
             recordTitle = My.Application.CommandLineArgs(0)
             recordText = "Beschreibung der Sendung"
             recordTU = My.Application.CommandLineArgs(9)
             pro = "1"
             recordRa = "4"
         ElseIf PATH8 = "3" Then
-            recordkey = stationAnalog(My.Application.CommandLineArgs(1))(1)
+            recordChannel = stationAnalog(My.Application.CommandLineArgs(1))(1)
             recordsr = "0"
-            recordStation = stationAnalog(My.Application.CommandLineArgs(1))(0)
+            recordChannelKey = stationAnalog(My.Application.CommandLineArgs(1))(0)
             recordTitle = My.Application.CommandLineArgs(0)
             recordText = "Beschreibung der Sendung"
             recordTU = My.Application.CommandLineArgs(9)
             pro = "1"
             recordRa = "4"
         ElseIf PATH8 = "2" Then
-            recordkey = stationDVBC(My.Application.CommandLineArgs(1))(1)
+            recordChannel = stationDVBC(My.Application.CommandLineArgs(1))(1)
             recordsr = "0"
-            recordStation = stationDVBC(My.Application.CommandLineArgs(1))(0)
+            recordChannelKey = stationDVBC(My.Application.CommandLineArgs(1))(0)
             recordTitle = My.Application.CommandLineArgs(0)
             recordText = "Beschreibung der Sendung"
             recordTU = My.Application.CommandLineArgs(9)
             pro = "1"
             recordRa = "4"
         ElseIf PATH8 = "1" Then
-            recordkey = stationSat(My.Application.CommandLineArgs(1))(1)
+            recordChannel = stationSat(My.Application.CommandLineArgs(1))(1)
             recordsr = "0"
-            recordStation = stationSat(My.Application.CommandLineArgs(1))(0)
+            recordChannelKey = stationSat(My.Application.CommandLineArgs(1))(0)
             recordTitle = My.Application.CommandLineArgs(0)
             recordText = "Beschreibung der Sendung"
             recordTU = My.Application.CommandLineArgs(9)
@@ -288,18 +288,18 @@ Public Class Form1
         recordSa = "0"
         recordUI = My.Application.CommandLineArgs(10)
         recordLg = "1031"
-        recordS1 = "2057"
-        recordS2 = "0"
-        recordAC = "0"
+        recordLg2 = "2057"
+        recordPreRec = "0"
+        recordPostRec = "0"
         recordSH = PARAMETER0
         recordZu = PATH3
         recordTR = "2000"
-        recordTS = "4000"
+        recordTileSize = "4000"
         recordTi = "0"
         recordRF = "1"
         recordAu = "2"
         recordAC3 = "1"
-        recordAud = "1"
+        recordSubtitle = "1"
         recordRad = "2"
         If CInt(My.Application.CommandLineArgs(3)) > 1800 Then
             MsgBox("Aufnahme überschreitet Maximalaufnahmezeit der Demoversion!" & vbLf & "Setze Wert auf 30 Minuten.")
@@ -309,14 +309,14 @@ Public Class Form1
         recordLen = CStr(Math.Min(1800, CInt(My.Application.CommandLineArgs(3))))
         ' StartMonthUTC is stored zero-based, so March (3) is written as 2. The overlap check in
         ' AskRecStart adds 1 back, so both sides must change together.
-        record = record & " Channel=" & Chr(34) & recordkey & Chr(34) & " StartYearUTC=" & Chr(34) & recordYear & Chr(34) & " StartMonthUTC=" & Chr(34) & recordMonth - 1 & Chr(34) & " StartDayUTC=" & Chr(34) & recordDay & Chr(34) & " StartHourUTC=" & Chr(34) & recordHour & Chr(34) & " StartMinuteUTC=" & Chr(34) & recordMin & Chr(34) & " StartSecondUTC=" & Chr(34) & recordsr & Chr(34)
-        record = record & " ChannelKey=" & Chr(34) & recordStation & Chr(34) & " Title=" & Chr(34) & AttributeText(CStr(recordTitle)) & Chr(34) & " Text=" & Chr(34) & recordText & Chr(34) & " TimerUid=" & Chr(34) & AttributeText(CStr(recordTU)) & Chr(34) & " Status=" & Chr(34) & pro & Chr(34) & " Flags=" & Chr(34) & recordRa & Chr(34)
+        record = record & " Channel=" & Chr(34) & recordChannel & Chr(34) & " StartYearUTC=" & Chr(34) & recordYear & Chr(34) & " StartMonthUTC=" & Chr(34) & recordMonth - 1 & Chr(34) & " StartDayUTC=" & Chr(34) & recordDay & Chr(34) & " StartHourUTC=" & Chr(34) & recordHour & Chr(34) & " StartMinuteUTC=" & Chr(34) & recordMin & Chr(34) & " StartSecondUTC=" & Chr(34) & recordsr & Chr(34)
+        record = record & " ChannelKey=" & Chr(34) & recordChannelKey & Chr(34) & " Title=" & Chr(34) & AttributeText(CStr(recordTitle)) & Chr(34) & " Text=" & Chr(34) & recordText & Chr(34) & " TimerUid=" & Chr(34) & AttributeText(CStr(recordTU)) & Chr(34) & " Status=" & Chr(34) & pro & Chr(34) & " Flags=" & Chr(34) & recordRa & Chr(34)
         ' PARAMETER0 fills both Shutdown and ShutdownMode (through recordSH), so the two
         ' attributes always carry the same digit.
         record = record & " Shutdown=" & Chr(34) & PARAMETER0 & Chr(34) & " DurationSecs=" & Chr(34) & recordLen & Chr(34) & " Sunday=" & Chr(34) & recordSu & Chr(34) & " Monday=" & Chr(34) & recordMo & Chr(34) & " Tuesday=" & Chr(34) & recordTue & Chr(34) & " Wednesday=" & Chr(34) & recordWe & Chr(34) & " Thursday=" & Chr(34) & recordTh & Chr(34) & " Friday=" & Chr(34) & recordFr & Chr(34) & " Saturday=" & Chr(34) & recordSa & Chr(34)
-        record = record & " UserName=" & Chr(34) & AttributeText(recordUI) & Chr(34) & " Stream_language_1=" & Chr(34) & recordLg & Chr(34) & " Stream_language_2=" & Chr(34) & recordS1 & Chr(34) & " PreRecTime=" & Chr(34) & recordS2 & Chr(34) & " PostRecTime=" & Chr(34) & recordAC & Chr(34) & " ShutdownMode=" & Chr(34) & recordSH & Chr(34)
-        record = record & " RecordingDir=" & Chr(34) & recordZu & Chr(34) & " TimeShiftSize=" & Chr(34) & recordTR & Chr(34) & " TileSize=" & Chr(34) & recordTS & Chr(34) & " EnableTiling=" & Chr(34) & recordTi & Chr(34) & " EnableTsRemoval=" & Chr(34) & recordRF & Chr(34)
-        record = record & " TvRecFormat=" & Chr(34) & PARAMETER1 & Chr(34) & " TvRecAudio=" & Chr(34) & recordAu & Chr(34) & " TvRecAC3=" & Chr(34) & recordAC3 & Chr(34) & " TvRecTTX=" & Chr(34) & "1" & Chr(34) & " TvRecSubtitle=" & Chr(34) & recordAud & Chr(34) & " RadioRecFormat=" & Chr(34) & recordRad & Chr(34)
+        record = record & " UserName=" & Chr(34) & AttributeText(recordUI) & Chr(34) & " Stream_language_1=" & Chr(34) & recordLg & Chr(34) & " Stream_language_2=" & Chr(34) & recordLg2 & Chr(34) & " PreRecTime=" & Chr(34) & recordPreRec & Chr(34) & " PostRecTime=" & Chr(34) & recordPostRec & Chr(34) & " ShutdownMode=" & Chr(34) & recordSH & Chr(34)
+        record = record & " RecordingDir=" & Chr(34) & recordZu & Chr(34) & " TimeShiftSize=" & Chr(34) & recordTR & Chr(34) & " TileSize=" & Chr(34) & recordTileSize & Chr(34) & " EnableTiling=" & Chr(34) & recordTi & Chr(34) & " EnableTsRemoval=" & Chr(34) & recordRF & Chr(34)
+        record = record & " TvRecFormat=" & Chr(34) & PARAMETER1 & Chr(34) & " TvRecAudio=" & Chr(34) & recordAu & Chr(34) & " TvRecAC3=" & Chr(34) & recordAC3 & Chr(34) & " TvRecTTX=" & Chr(34) & "1" & Chr(34) & " TvRecSubtitle=" & Chr(34) & recordSubtitle & Chr(34) & " RadioRecFormat=" & Chr(34) & recordRad & Chr(34)
         record = record & "/>"
         Return record
     End Function
