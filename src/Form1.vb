@@ -310,7 +310,7 @@ Public Class Form1
         ' StartMonthUTC is stored zero-based, so March (3) is written as 2. The overlap check in
         ' AskRecStart adds 1 back, so both sides must change together.
         record = record & " Channel=" & Chr(34) & recordChannel & Chr(34) & " StartYearUTC=" & Chr(34) & recordYear & Chr(34) & " StartMonthUTC=" & Chr(34) & recordMonth - 1 & Chr(34) & " StartDayUTC=" & Chr(34) & recordDay & Chr(34) & " StartHourUTC=" & Chr(34) & recordHour & Chr(34) & " StartMinuteUTC=" & Chr(34) & recordMin & Chr(34) & " StartSecondUTC=" & Chr(34) & recordsr & Chr(34)
-        record = record & " ChannelKey=" & Chr(34) & recordChannelKey & Chr(34) & " Title=" & Chr(34) & AttributeText(CStr(recordTitle)) & Chr(34) & " Text=" & Chr(34) & recordText & Chr(34) & " TimerUid=" & Chr(34) & AttributeText(CStr(recordTU)) & Chr(34) & " Status=" & Chr(34) & pro & Chr(34) & " Flags=" & Chr(34) & recordRa & Chr(34)
+        record = record & " ChannelKey=" & Chr(34) & recordChannelKey & Chr(34) & " Title=" & Chr(34) & AttributeText(recordTitle) & Chr(34) & " Text=" & Chr(34) & recordText & Chr(34) & " TimerUid=" & Chr(34) & AttributeText(recordTU) & Chr(34) & " Status=" & Chr(34) & pro & Chr(34) & " Flags=" & Chr(34) & recordRa & Chr(34)
         ' PARAMETER0 fills both Shutdown and ShutdownMode (through recordSH), so the two
         ' attributes always carry the same digit.
         record = record & " Shutdown=" & Chr(34) & PARAMETER0 & Chr(34) & " DurationSecs=" & Chr(34) & recordLen & Chr(34) & " Sunday=" & Chr(34) & recordSu & Chr(34) & " Monday=" & Chr(34) & recordMo & Chr(34) & " Tuesday=" & Chr(34) & recordTue & Chr(34) & " Wednesday=" & Chr(34) & recordWe & Chr(34) & " Thursday=" & Chr(34) & recordTh & Chr(34) & " Friday=" & Chr(34) & recordFr & Chr(34) & " Saturday=" & Chr(34) & recordSa & Chr(34)
@@ -522,7 +522,6 @@ Public Class Form1
 
         Dim timednow As Date = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         Dim Programmierung As Boolean = False
-        timednow = DateTime.Parse(CStr(timednow))
         Dim timednowplusdur As Date = timednow.AddSeconds(CLng(dur))
         c = 0
         Anfang = 0
@@ -814,8 +813,7 @@ Public Class Form1
         Dim endStamp As String
         Dim dateiTime As Date
 
-        endTim = XmlTimeSt
-        endStamp = CStr(endTim)
+        endStamp = XmlTimeSt
         ' The task starts 30 seconds after the given time. The end is the given time plus laenge,
         ' measured from the unshifted start.
         endTim = DateAdd("s", 30, CDate(XmlTimeSt)) 'string datumzeit converted and thirty seconds overlaped
@@ -919,7 +917,6 @@ Public Class Form1
         scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth.PadLeft(2, "0"c) & "-" & recordDay.PadLeft(2, "0"c) & "-" & recordHour.PadLeft(2, "0"c) & "-" & recordMin.PadLeft(2, "0"c)
         checkDat = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
-        checkDat = DateTime.Parse(CStr(checkDat))
 
         Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
         datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
@@ -1034,7 +1031,6 @@ Public Class Form1
         scheduleRecordername = "THCScheduledTask" & recordYear & "-" & recordMonth.PadLeft(2, "0"c) & "-" & recordDay.PadLeft(2, "0"c) & "-" & recordHour.PadLeft(2, "0"c) & "-" & recordMin.PadLeft(2, "0"c)
         checkDat = CDate(recordDay & "." & recordMonth & "." & recordYear & " " & recordHour & ":" & recordMin & ":00")
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
-        checkDat = DateTime.Parse(CStr(checkDat))
 
         Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
         datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
@@ -1137,7 +1133,6 @@ Public Class Form1
         ' Subtracting two minutes carries across midnight: a start at 00:01 gives 23:59 on the
         ' previous day.
         checkDat = checkDat.Subtract(New TimeSpan(0, 2, 0))
-        checkDat = DateTime.Parse(CStr(checkDat))
 
         Dim datumteil1 As String = "THCScheduledTask" & checkDat.Year & "-"
         datumteil = datumteil1 & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-"
@@ -1170,7 +1165,7 @@ Public Class Form1
         If datestartRec <> datestoprec Or datestartRec = CDate("01.01.2000 12:00:00") Then
             ' Both tasks get the recording duration as length, so the wake task's end boundary
             ' lies two minutes before the recorder task's.
-            setScheduler(CStr(checkDat.Year) & "-" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "T" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & ":00", recordDur, """" & PATH0 & "\InstTool.exe" & """", scheduleWakename, False)
+            setScheduler(checkDat.Year & "-" & IIf(Len(checkDat.Month.ToString()) < 2, "0" & checkDat.Month, checkDat.Month) & "-" & IIf(Len(checkDat.Day.ToString()) < 2, "0" & checkDat.Day, checkDat.Day) & "T" & IIf(Len(checkDat.Hour.ToString()) < 2, "0" & checkDat.Hour, checkDat.Hour) & ":" & IIf(Len(checkDat.Minute.ToString()) < 2, "0" & checkDat.Minute, checkDat.Minute) & ":00", recordDur, """" & PATH0 & "\InstTool.exe" & """", scheduleWakename, False)
             setScheduler(recordYear & "-" & recordMonth & "-" & recordDay & "T" & recordHour.PadLeft(2, "0"c) & ":" & recordMin.PadLeft(2, "0"c) & ":00", recordDur, """" & PATH0 & "\CinergyDVR.exe" & """", scheduleRecordername, True)
         End If
     End Sub
@@ -1181,7 +1176,6 @@ Public Class Form1
     ''' </summary>
     Private Function UCT(ByVal time As Date) As Array
         Dim utc(4) As String
-        time = DateTime.Parse(CStr(time))
         Dim utcminus As TimeSpan
         utcminus = New TimeSpan(0, 0, 0, 0)
 
