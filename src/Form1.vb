@@ -362,21 +362,21 @@ Public Class Form1
         Dim span As TimeSpan
         span = New TimeSpan(0, 2, 0, 0)
 
-        Dim time1 As String
-        Dim time2 As Object
-        Dim time3 As Object
-        Dim time4 As Object
-        Dim time5 As Object
-        Dim time6 As Object
-        Dim time8 As Object
+        Dim entryDay As String
+        Dim entryMonth As Object
+        Dim entryYear As Object
+        Dim entryHour As Object
+        Dim entryMinute As Object
+        Dim entrySeconds As Object
+        Dim entryDuration As Object
 
-        time1 = ""
-        time2 = ""
-        time3 = ""
-        time4 = ""
-        time5 = ""
-        time6 = ":00"
-        time8 = ""
+        entryDay = ""
+        entryMonth = ""
+        entryYear = ""
+        entryHour = ""
+        entryMinute = ""
+        entrySeconds = ":00"
+        entryDuration = ""
         line = ""
 
         a = PATH1
@@ -423,31 +423,31 @@ Public Class Form1
                     ' closing quote and the space before the next name.
                     Anfang = InStr(line, "StartYearUTC", CompareMethod.Text) + 14
                     c = InStr(line, "StartMonthUTC", CompareMethod.Text)
-                    time3 = Mid(line, Anfang, c - Anfang - 2)
+                    entryYear = Mid(line, Anfang, c - Anfang - 2)
                     Anfang = InStr(line, "StartMonthUTC", CompareMethod.Text) + 15
                     c = InStr(line, "StartDayUTC", CompareMethod.Text)
                     ' Mid returns text, and adding 1 converts it to a number. This turns the
                     ' stored zero-based month back into 1 to 12.
-                    time2 = Mid(line, Anfang, c - Anfang - 2) + 1
+                    entryMonth = Mid(line, Anfang, c - Anfang - 2) + 1
                     Anfang = InStr(line, "StartDayUTC", CompareMethod.Text) + 13
                     c = InStr(line, "StartHourUTC", CompareMethod.Text)
-                    time1 = Mid(line, Anfang, c - Anfang - 2)
+                    entryDay = Mid(line, Anfang, c - Anfang - 2)
                     Anfang = InStr(line, "StartHourUTC", CompareMethod.Text) + 14
                     c = InStr(line, "StartMinuteUTC", CompareMethod.Text)
-                    time4 = Mid(line, Anfang, c - Anfang - 2)
+                    entryHour = Mid(line, Anfang, c - Anfang - 2)
                     Anfang = InStr(line, "StartMinuteUTC", CompareMethod.Text) + 16
                     c = InStr(line, "StartSecondUTC", CompareMethod.Text)
-                    time5 = Mid(line, Anfang, c - Anfang - 2)
+                    entryMinute = Mid(line, Anfang, c - Anfang - 2)
                     ' DurationSecs (12 characters) plus =" gives 14. The value ends at the quote
                     ' found by the Sunday search, so no "- 2" is needed.
                     Anfang = InStr(line, "DurationSecs", CompareMethod.Text) + 14
                     c = InStr(line, """ Sunday=", CompareMethod.Text)
-                    time8 = Mid(line, Anfang, c - Anfang)
+                    entryDuration = Mid(line, Anfang, c - Anfang)
 
                     ' The day.month.year order again needs a culture that parses it that way.
-                    ' Seconds are always zero here because time5 holds the minute.
-                    checkDat = DateTime.Parse(time1 & "." & time2 & "." & time3 & " " & time4 & ":" & time5 & time6)
-                    datum = checkDat.AddSeconds(time8)
+                    ' Seconds are always zero here, as StartSecondUTC is not read.
+                    checkDat = DateTime.Parse(entryDay & "." & entryMonth & "." & entryYear & " " & entryHour & ":" & entryMinute & entrySeconds)
+                    datum = checkDat.AddSeconds(entryDuration)
 
                     ' There are three inclusive tests: the new start lies inside an existing
                     ' entry, the new end lies inside one, or an existing start lies inside the new
@@ -532,21 +532,21 @@ Public Class Form1
         Dim span As TimeSpan
         span = New TimeSpan(0, 2, 0, 0)
 
-        Dim time1 As String
-        Dim time2 As Object
-        Dim time3 As Object
-        Dim time4 As Object
-        Dim time5 As Object
-        Dim time6 As Object
-        Dim time8 As Object
+        Dim entryDay As String
+        Dim entryMonth As Object
+        Dim entryYear As Object
+        Dim entryHour As Object
+        Dim entryMinute As Object
+        Dim entrySeconds As Object
+        Dim entryDuration As Object
 
-        time1 = ""
-        time2 = ""
-        time3 = ""
-        time4 = ""
-        time5 = ""
-        time6 = ":00"
-        time8 = ""
+        entryDay = ""
+        entryMonth = ""
+        entryYear = ""
+        entryHour = ""
+        entryMinute = ""
+        entrySeconds = ":00"
+        entryDuration = ""
         line = ""
 
         a = PATH1
@@ -593,26 +593,26 @@ Public Class Form1
 
                                 Anfang = InStr(line, "StartYearUTC", CompareMethod.Text) + 14
                                 c = InStr(line, "StartMonthUTC", CompareMethod.Text)
-                                time3 = Mid(line, Anfang, c - Anfang - 2)
+                                entryYear = Mid(line, Anfang, c - Anfang - 2)
                                 Anfang = InStr(line, "StartMonthUTC", CompareMethod.Text) + 15
                                 c = InStr(line, "StartDayUTC", CompareMethod.Text)
-                                time2 = Mid(line, Anfang, c - Anfang - 2) + 1
+                                entryMonth = Mid(line, Anfang, c - Anfang - 2) + 1
                                 Anfang = InStr(line, "StartDayUTC", CompareMethod.Text) + 13
                                 c = InStr(line, "StartHourUTC", CompareMethod.Text)
-                                time1 = Mid(line, Anfang, c - Anfang - 2)
+                                entryDay = Mid(line, Anfang, c - Anfang - 2)
                                 Anfang = InStr(line, "StartHourUTC", CompareMethod.Text) + 14
                                 c = InStr(line, "StartMinuteUTC", CompareMethod.Text)
-                                time4 = Mid(line, Anfang, c - Anfang - 2)
+                                entryHour = Mid(line, Anfang, c - Anfang - 2)
                                 Anfang = InStr(line, "StartMinuteUTC", CompareMethod.Text) + 16
                                 c = InStr(line, "StartSecondUTC", CompareMethod.Text)
-                                time5 = Mid(line, Anfang, c - Anfang - 2)
+                                entryMinute = Mid(line, Anfang, c - Anfang - 2)
                                 Anfang = InStr(line, "DurationSecs", CompareMethod.Text) + 14
                                 c = InStr(line, """ Sunday=", CompareMethod.Text)
-                                time8 = Mid(line, Anfang, c - Anfang)
+                                entryDuration = Mid(line, Anfang, c - Anfang)
 
-                                checkDat = DateTime.Parse(time1 & "." & time2 & "." & time3 & " " & time4 & ":" & time5 & time6)
+                                checkDat = DateTime.Parse(entryDay & "." & entryMonth & "." & entryYear & " " & entryHour & ":" & entryMinute & entrySeconds)
                                 checkDat = checkDat.AddHours(1)
-                                datum = checkDat.AddSeconds(time8)
+                                datum = checkDat.AddSeconds(entryDuration)
 
                                 If checkDat < timednow And datum > timednow Then
                                     MsgBox("Achtung: Die Zeitangabe (Anfangszeit) überschneidet sich mit bereits programmierten" & vbLf & "Aufnahmen. Bitte programmieren Sie erneut!")
